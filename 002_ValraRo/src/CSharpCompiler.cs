@@ -1,0 +1,49 @@
+using System;
+using System.CodeDom.Compiler;
+
+namespace ValraRo
+{
+    static class CSharpCompiler
+    {
+        internal static string Compile(string value, string filename)
+        {
+            try
+            {
+                // Null or empty source skips compilation and yields an empty string rather than an
+                // assembly name.
+                if (!string.IsNullOrEmpty(value))
+                {
+                    var csc = new Microsoft.CSharp.CSharpCodeProvider();
+                    var cp = new CompilerParameters();
+                    // The assembly is loaded into the current process, so results.CompiledAssembly
+                    // is available without a separate load step.
+                    cp.GenerateInMemory = true;
+                    cp.GenerateExecutable = false;
+                    cp.TreatWarningsAsErrors = true;
+                    cp.WarningLevel = 4;
+                    cp.ReferencedAssemblies.Add("System.dll");
+                    cp.ReferencedAssemblies.Add("System.Windows.Forms.dll");
+                    cp.ReferencedAssemblies.Add("System.Drawing.dll");
+                    cp.ReferencedAssemblies.Add(@"C:\SVN\ValraRo\PeldeNo\bin\Debug\PeldeNo.dll");
+                    cp.OutputAssembly = filename;
+                    var results = csc.CompileAssemblyFromSource(cp, value);
+                    // Any error, including a warning promoted by TreatWarningsAsErrors, aborts
+                    // here; the thrown exception carries no compiler messages.
+                    if (results.Errors.HasErrors)
+                        throw new Exception();
+                    return results.CompiledAssembly.FullName;
+                }
+                else
+                    return string.Empty; 
+            }
+            catch
+            {
+                throw;
+            }
+        }
+        /// <summary>
+        /// Suffix for library output files.
+        /// </summary>
+        internal static string ext = ".dll";
+    }
+}
