@@ -24,7 +24,7 @@ namespace ValraRo
                     cp.ReferencedAssemblies.Add("System.dll");
                     cp.ReferencedAssemblies.Add("System.Windows.Forms.dll");
                     cp.ReferencedAssemblies.Add("System.Drawing.dll");
-                    cp.ReferencedAssemblies.Add(@"C:\SVN\ValraRo\PeldeNo\bin\Debug\PeldeNo.dll");
+                    cp.ReferencedAssemblies.Add(typeof(PeldeNo.MyForm).Assembly.Location);
                     cp.OutputAssembly = filename;
                     var results = csc.CompileAssemblyFromSource(cp, value);
                     // Any error, including a warning promoted by TreatWarningsAsErrors, aborts
