@@ -24,7 +24,7 @@ namespace ValraRo
 
         readonly CheckedListBox SkinList = new CheckedListBox {Dock = DockStyle.Fill, CheckOnClick = true};
 
-        readonly CheckBox Library = new CheckBox {Text = "Library"};
+        readonly CheckBox Library = new CheckBox {Text = "Library", AutoSize = true};
 
         readonly ToolStripStatusLabel Status = new ToolStripStatusLabel();
 
