@@ -71,10 +71,8 @@ namespace PeldeNo.Tests
             using (var form = new MyForm {BackColor = Color.White, BackColorShadow = Color.Navy, Size = new Size(300, 200)})
             {
                 var strip = new MyFormToolStrip {Size = new Size(200, 25)};
-                var status = new MyFormStatusStrip();
                 var button = new MyFormButton {Bounds = new Rectangle(10, 60, 80, 30)};
                 form.Controls.Add(strip);
-                form.Controls.Add(status);
                 form.Controls.Add(button);
                 form.Show();
 
