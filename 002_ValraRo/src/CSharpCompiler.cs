@@ -1,5 +1,6 @@
 using System;
 using System.CodeDom.Compiler;
+using System.Linq;
 
 namespace ValraRo
 {
@@ -28,9 +29,9 @@ namespace ValraRo
                     cp.OutputAssembly = filename;
                     var results = csc.CompileAssemblyFromSource(cp, value);
                     // Any error, including a warning promoted by TreatWarningsAsErrors, aborts
-                    // here; the thrown exception carries no compiler messages.
+                    // here; the thrown exception carries the compiler messages.
                     if (results.Errors.HasErrors)
-                        throw new Exception();
+                        throw new Exception(string.Join(Environment.NewLine, results.Errors.Cast<CompilerError>()));
                     return results.CompiledAssembly.FullName;
                 }
                 else

@@ -64,8 +64,8 @@ namespace ValraRo
 
 			R(ref header, "<namespace>", "JdFormDll.Decorator");
 
-			// Without the library option both placeholders are blanked; with it only
-			// "<reflection>" is filled, and "<assembly>" is left in the template text.
+			// Without the library option both placeholders are blanked; with it "<reflection>" is
+			// filled, and "<assembly>" is blanked as well.
 			if (!reflection)
 			{
 				R(ref header, "<reflection>", string.Empty);
@@ -89,6 +89,7 @@ namespace ValraRo
 				reflections += "[assembly: ComVisible(false)]\r\n";
 
 				R(ref header, "<reflection>", reflections);
+				R(ref header, "<assembly>", string.Empty);
 			}
 
 			var join = string.Empty;
