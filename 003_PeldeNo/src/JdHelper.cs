@@ -136,7 +136,7 @@ namespace PeldeNo
 				{
 					sf.Alignment = StringAlignment.Center;
 					sf.LineAlignment = StringAlignment.Center;
-					gp.DrawString(sc, f, new SolidBrush(c), (RectangleF)r, sf);
+					using (SolidBrush b = new SolidBrush(c)) gp.DrawString(sc, f, b, (RectangleF)r, sf);
 				}
 			}
 		}
@@ -202,7 +202,7 @@ namespace PeldeNo
 			}
 			using (GraphicsPath p = RoundRect((RectangleF)rectangle, 2, 2, 2, 2))
 			{
-				if(drawbackground) gp.FillPath(new SolidBrush(backcolor), p);
+				if(drawbackground) using (SolidBrush b = new SolidBrush(backcolor)) gp.FillPath(b, p);
 				if (showborder)
 				{
 					using (Pen pe = new Pen(c, 1))
@@ -242,12 +242,12 @@ namespace PeldeNo
 				{
 					if (backcolor.IsEqualTo(backcolorshadow, colorsdifferencepercent))
 					{
-						if (backcolor.IsLightColor()) gp.DrawPath(new Pen(backcolor.Change(-0.5), 1), p);
-						else gp.DrawPath(new Pen(backcolor.Change(0.5), 1), p);
+						if (backcolor.IsLightColor()) using (Pen pe = new Pen(backcolor.Change(-0.5), 1)) gp.DrawPath(pe, p);
+						else using (Pen pe = new Pen(backcolor.Change(0.5), 1)) gp.DrawPath(pe, p);
 					}
 					else
 					{
-						gp.DrawPath(new Pen(backcolorshadow, 1), p);
+						using (Pen pe = new Pen(backcolorshadow, 1)) gp.DrawPath(pe, p);
 					}
 				}
 			}
@@ -308,11 +308,12 @@ namespace PeldeNo
 								bd.LineJoin = LineJoin.Round;
 								gp.DrawPath(bd, gpath);
 							}
-							gp.FillPath(new SolidBrush(color), gpath);
+							using (SolidBrush b = new SolidBrush(color)) gp.FillPath(b, gpath);
 						}
 					}
 				}
 			}
+			gp.Dispose();
 			return bmp;
 		}
 	}

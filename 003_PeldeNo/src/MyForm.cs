@@ -535,8 +535,9 @@ namespace PeldeNo
             {
                 // LParam holds screen coordinates as two signed 16-bit halves. The short casts
                 // keep negative positions on monitors left of or above the primary one. For
-                // example, 0xFFF60064 gives x = 100 and y = -10.
-                pt = new System.Drawing.Point((short)(m.LParam.ToInt32() & 0xFFFF), (short)(m.LParam.ToInt32() >> 16));
+                // example, 0xFFF60064 gives x = 100 and y = -10. It is read as 64 bits, since in
+                // a 64-bit process such a value does not fit ToInt32.
+                pt = new System.Drawing.Point((short)(m.LParam.ToInt64() & 0xFFFF), (short)(m.LParam.ToInt64() >> 16));
                 //convert screen point to client coordinates.
                 pt = this.PointToClient(pt);
                 if (this.IsMoveable)
@@ -643,7 +644,7 @@ namespace PeldeNo
             if (this.ControlBox)
             {
                 if (JdHelper.CloseArea(this.ClientRectangle, this.Padding).Contains(e.Location))
-                    this.OnFormClosing(new System.Windows.Forms.FormClosingEventArgs(System.Windows.Forms.CloseReason.UserClosing, false));
+                    this.Close();
 
                 bool x;
                 // x is false only when the click is on the maximise area, MaximizeBox is on and
@@ -680,7 +681,7 @@ namespace PeldeNo
             // The whole surface is first filled with BorderColor. The padding margin left around
             // the client and caption areas then stays that colour as the frame.
             g.Clear(this.BorderColor);
-            g.FillRectangle(new System.Drawing.SolidBrush(this.BorderColor), this.ClientRectangle);
+            using (System.Drawing.SolidBrush b = new System.Drawing.SolidBrush(this.BorderColor)) g.FillRectangle(b, this.ClientRectangle);
             JdHelper.DrawRectBorder(g, JdHelper.ClientArea(this.ClientRectangle, this.Padding), this.BackColor, this.BackColorShadow, this.ColorsDifferencePercent,
                 this.ShowClientBorder, true);
             // The enum's underlying byte value is scaled by 1.6. For example, if the value is 20,
@@ -695,7 +696,7 @@ namespace PeldeNo
                 rct.Inflate(-4, -4);
                 if (this.IconImage != null)
                     g.DrawImage(this.IconImage, rct);
-                else
+                else if (this.Icon != null)
                 {
                     // ToBitmap creates a new bitmap on every paint, so it is disposed right away.
                     using (System.Drawing.Bitmap b = this.Icon.ToBitmap()) g.DrawImage(b, rct);
@@ -792,7 +793,7 @@ namespace PeldeNo
                     }
                     // Filled after the shadow stroke so the text face covers the inner half of the
                     // outline.
-                    gp.FillPath(new System.Drawing.SolidBrush(this.TextCaptionColor), capPath);
+                    using (System.Drawing.SolidBrush b = new System.Drawing.SolidBrush(this.TextCaptionColor)) gp.FillPath(b, capPath);
                 }
             }
         }

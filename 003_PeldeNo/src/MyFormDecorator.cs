@@ -240,9 +240,9 @@ namespace PeldeNo
                 doc.Load(filename);
                 XmlNode node = doc.SelectSingleNode("JdFormDecorator");
 
-                // A root with no children leaves the form unchanged and raises no OnLoad. A
-                // missing root makes node null, and HasChildNodes then throws.
-                if (node.HasChildNodes)
+                // A missing root, or one with no children, leaves the form unchanged and raises no
+                // OnLoad.
+                if (node != null && node.HasChildNodes)
                 {
                     // Each missing element reads as an empty string, so the parsers' defaults
                     // apply to it.

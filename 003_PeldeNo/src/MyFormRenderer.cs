@@ -52,7 +52,7 @@ namespace PeldeNo {
 			if (e.ToolStrip is MyFormStatusStrip) {
 				// The top line uses the strip's back colour passed through the border shade. It is
 				// one pixel wide and spans the full affected width.
-				e.Graphics.DrawLine(new Pen(Table.BorderColor(e.BackColor), 1), e.AffectedBounds.Left, e.AffectedBounds.Top, e.AffectedBounds.Right, e.AffectedBounds.Top);
+				using (Pen pen = new Pen(Table.BorderColor(e.BackColor), 1)) e.Graphics.DrawLine(pen, e.AffectedBounds.Left, e.AffectedBounds.Top, e.AffectedBounds.Right, e.AffectedBounds.Top);
 			}
 		}
 	}

@@ -99,7 +99,11 @@ namespace PeldeNo.Tests
             {
                 var decorator = new MyFormDecorator(form, folder);
                 string file = Jdf("wrong", "<Decorator><BackColor>#FF112233</BackColor></Decorator>");
-                Assert.Throws<NullReferenceException>(() => decorator.Load(file));
+                bool loaded = false;
+                decorator.OnLoad += (s, e) => loaded = true;
+                decorator.Load(file);
+                Assert.False(loaded);
+                Assert.Equal(Color.White.ToArgb(), form.BackColor.ToArgb());
                 Assert.Throws<NullReferenceException>(() => new MyFormProperties(file, decorator));
             }
         }

@@ -56,6 +56,27 @@ namespace PeldeNo.Tests
             form.WindowState = FormWindowState.Normal;
             form.ClickOn(JdHelper.CloseArea(form.ClientRectangle, form.Padding));
             Assert.True(form.IsDisposed);
+
+            var shown = new ClickableForm {Size = new Size(300, 200)};
+            bool closed = false;
+            shown.FormClosed += (s, e) => closed = true;
+            shown.Show();
+            shown.ClickOn(JdHelper.CloseArea(shown.ClientRectangle, shown.Padding));
+            Assert.True(closed);
+            Assert.True(shown.IsDisposed);
+        }
+
+        [Fact]
+        public void TheFramePaintsWithTheIconOnceAnIconImageIsTakenAway()
+        {
+            using (var form = new MyForm {Size = new Size(300, 200), BorderColor = Color.Red})
+            using (var bitmap = new Bitmap(300, 200))
+            {
+                form.IconImage = new Bitmap(24, 24);
+                form.IconImage = null;
+                form.DrawToBitmap(bitmap, new Rectangle(0, 0, 300, 200));
+                Assert.Equal(Color.Red.ToArgb(), bitmap.GetPixel(3, 100).ToArgb());
+            }
         }
 
         [Fact]
