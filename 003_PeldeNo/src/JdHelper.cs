@@ -123,7 +123,7 @@ namespace PeldeNo
 			return new Rectangle(r.Left - r.Width, r.Top, r.Width, r.Height);
 		}
 
-		private static void DrawRectangle(Graphics gp, Rectangle r, Color c, ButtonsType type, FormWindowState state=FormWindowState.Normal)
+		private static void DrawCaptionButton(Graphics gp, Rectangle r, Color c, ButtonsType type, FormWindowState state=FormWindowState.Normal)
 		{
 			// The glyph depends on the button type, and for resize on whether the window is
 			// maximized. It is drawn in Webdings, centred in r.
@@ -144,19 +144,19 @@ namespace PeldeNo
 		internal static void DrawMinimize(Graphics gp, Rectangle rectangle, Color color, Padding padding)
 		{
 			Rectangle rm = MinimizeArea(rectangle, padding);
-			DrawRectangle(gp, rm, color,ButtonsType.Minimize);
+			DrawCaptionButton(gp, rm, color,ButtonsType.Minimize);
 		}
 
 		internal static void DrawResize(Graphics gp, Rectangle rectangle, Color color, Padding padding, FormWindowState state)
 		{
 			Rectangle ra = ResizeArea(rectangle, padding);
-			DrawRectangle(gp, ra, color, ButtonsType.Resize, state);
+			DrawCaptionButton(gp, ra, color, ButtonsType.Resize, state);
 		}
 
 		internal static void DrawClose(Graphics gp, Rectangle rectangle, Color color, Padding padding)
 		{
 			Rectangle rc = CloseArea(rectangle, padding);
-			DrawRectangle(gp, rc, color, ButtonsType.Close);
+			DrawCaptionButton(gp, rc, color, ButtonsType.Close);
 		}
 
 		internal static void DrawBorder3D(Graphics gp, Rectangle rectangle, Border3DStyle style)

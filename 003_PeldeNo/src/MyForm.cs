@@ -25,7 +25,7 @@ namespace PeldeNo
         /// HTCAPTION, double-clicking it would otherwise let the system maximise or restore the
         /// window.
         /// </summary>
-        protected const int WM_LBUTTONDBLCLK = 0x00A3;
+        protected const int WM_NCLBUTTONDBLCLK = 0x00A3;
         /// <summary>
         /// Tooltip display duration in milliseconds, passed to ToolTip.Show.
         /// </summary>
@@ -520,7 +520,7 @@ namespace PeldeNo
         {
             // Swallowed before any other handling, so caption double-clicks never reach the
             // system.
-            if (m.Msg == WM_LBUTTONDBLCLK) return;
+            if (m.Msg == WM_NCLBUTTONDBLCLK) return;
 
             // When moving is disabled, the system move command and a left press on the caption are
             // both eaten. This stops keyboard and menu moves, not only mouse drags.
@@ -598,7 +598,7 @@ namespace PeldeNo
         {
             base.OnMouseMove(e);
             int X, Y;
-            string str;
+            string label;
             // The button areas are checked in the order close, minimise, maximise. Leaving every
             // area resets OnControlBox, which lets the next entry show its tooltip again.
             if (this.ControlBox && JdHelper.CloseArea(this.ClientRectangle, this.Padding).Contains(e.Location))
@@ -628,8 +628,8 @@ namespace PeldeNo
                     X = JdHelper.ResizeArea(this.ClientRectangle, this.Padding).Left;
                     Y = JdHelper.ResizeArea(this.ClientRectangle, this.Padding).Bottom;
                     // The label follows the current state: a maximised window offers "Normal".
-                    str = (this.WindowState == System.Windows.Forms.FormWindowState.Maximized ? "Normal" : "Maximize");
-                    MyToolTip.Show(str, this, X, Y, MyForm.TTDelay);
+                    label = (this.WindowState == System.Windows.Forms.FormWindowState.Maximized ? "Normal" : "Maximize");
+                    MyToolTip.Show(label, this, X, Y, MyForm.TTDelay);
                     this.OnControlBox = true;
                 }
             }
@@ -646,13 +646,13 @@ namespace PeldeNo
                 if (JdHelper.CloseArea(this.ClientRectangle, this.Padding).Contains(e.Location))
                     this.Close();
 
-                bool x;
-                // x is false only when the click is on the maximise area, MaximizeBox is on and
-                // the form is resizable. Only then is the state toggled between Normal and
+                bool keepState;
+                // keepState is false only when the click is on the maximise area, MaximizeBox is
+                // on and the form is resizable. Only then is the state toggled between Normal and
                 // Maximized.
-                if (this.MaximizeBox && JdHelper.ResizeArea(this.ClientRectangle, this.Padding).Contains(e.Location)) x = !this.IsResizable; else x = true;
+                if (this.MaximizeBox && JdHelper.ResizeArea(this.ClientRectangle, this.Padding).Contains(e.Location)) keepState = !this.IsResizable; else keepState = true;
 
-                if (!x)
+                if (!keepState)
                 {
                     if (this.WindowState == System.Windows.Forms.FormWindowState.Normal) this.WindowState = System.Windows.Forms.FormWindowState.Maximized;
                     else this.WindowState = System.Windows.Forms.FormWindowState.Normal;

@@ -61,7 +61,7 @@ namespace PeldeNo
 
                 // Captured once, so RestoreProperties always goes back to the settings the form
                 // had when this decorator was made.
-                InitalProperties = new MyFormProperties(form);
+                InitialProperties = new MyFormProperties(form);
 
                 Form = form;
             }
@@ -79,11 +79,11 @@ namespace PeldeNo
             return dir.FullName;
         }
 
-        private MyFormProperties InitalProperties;
+        private MyFormProperties InitialProperties;
 
         public void RestoreProperties()
         {
-            InitalProperties.SetProperties(Form);
+            InitialProperties.SetProperties(Form);
         }
 
         public void OpenDecoratorFolder()
