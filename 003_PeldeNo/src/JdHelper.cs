@@ -136,7 +136,7 @@ namespace PeldeNo
 				{
 					sf.Alignment = StringAlignment.Center;
 					sf.LineAlignment = StringAlignment.Center;
-					using (SolidBrush b = new SolidBrush(c)) gp.DrawString(sc, f, b, (RectangleF)r, sf);
+					using (SolidBrush b = new SolidBrush(c)) gp.DrawString(sc, f, b, r, sf);
 				}
 			}
 		}
@@ -200,7 +200,7 @@ namespace PeldeNo
 			{
 				c = backcolorshadow;
 			}
-			using (GraphicsPath p = RoundRect((RectangleF)rectangle, 2, 2, 2, 2))
+			using (GraphicsPath p = RoundRect(rectangle, 2, 2, 2, 2))
 			{
 				if(drawbackground) using (SolidBrush b = new SolidBrush(backcolor)) gp.FillPath(b, p);
 				if (showborder)
@@ -218,7 +218,7 @@ namespace PeldeNo
 		internal static void DrawRect(Graphics gp, Rectangle rectangle, Color backcolor, Color backcolorshadow, float round, bool drawborder, Percent colorsdifferencepercent)
 		{
 			rectangle.Inflate(2, 2);
-			using (GraphicsPath p = RoundRect((RectangleF)rectangle, round, round, round, round))
+			using (GraphicsPath p = RoundRect(rectangle, round, round, round, round))
 			{
 				using (LinearGradientBrush b = new LinearGradientBrush(rectangle, backcolor, backcolorshadow, LinearGradientMode.Vertical))
 				{
@@ -271,7 +271,7 @@ namespace PeldeNo
 			if (type == MessageBoxIcon.Question)
 			{
 				color=Color.Green;
-				r ="\u003F";
+				r ="?";
 			}
 			if (type == MessageBoxIcon.Hand)
 			{
@@ -298,7 +298,7 @@ namespace PeldeNo
 						{
 							sf.Alignment = StringAlignment.Center;
 							sf.LineAlignment = StringAlignment.Near;
-							gpath.AddString(r, font.FontFamily, (int)font.Style, (float)font.Size, rectangle, sf);
+							gpath.AddString(r, font.FontFamily, (int)font.Style, font.Size, rectangle, sf);
 							// The 6 px centred outline is drawn first and the fill goes on top.
 							// The fill hides the inner 3 px of the stroke, so only a 3 px halo of
 							// the colour Mix-ed with white shows around the glyph.

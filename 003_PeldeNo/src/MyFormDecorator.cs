@@ -143,8 +143,7 @@ namespace PeldeNo
         {
             var dir = new DirectoryInfo(MyFormPath);
             FileInfo[] info = dir.GetFiles("*.jdf");
-            return info.Cast<FileInfo>()
-                       .Select(f => f.FullName)
+            return info.Select(f => f.FullName)
                        .ToArray();
         }
 
@@ -398,8 +397,7 @@ namespace PeldeNo
         private string C2S(Color c)
         {
             // Written as #AARRGGBB so alpha is kept.
-            string sC = "#" + c.A.ToString("X2") + c.R.ToString("X2") + c.G.ToString("X2") + c.B.ToString("X2");
-            return sC;
+            return "#" + c.A.ToString("X2") + c.R.ToString("X2") + c.G.ToString("X2") + c.B.ToString("X2");
         }
 
         public Color S2C(string s)

@@ -140,7 +140,7 @@ namespace PeldeNo
 				upcolor = d;
 				downcolor = f.BackColor;
 			}
-			using (GraphicsPath p = JdHelper.RoundRect((RectangleF)rect, 2, 2, 2, 2))
+			using (GraphicsPath p = JdHelper.RoundRect(rect, 2, 2, 2, 2))
 			{
 				using (Brush b = new LinearGradientBrush(rect, upcolor, downcolor, LinearGradientMode.Vertical))
 				{

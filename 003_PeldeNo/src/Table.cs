@@ -41,15 +41,13 @@ namespace PeldeNo
             if (Form == null) return color;
 
             Color result = Color.Empty;
-            double per = 0;
             double diff = Form.BackColor.Diff(Form.BackColorShadow);
 
             if (Form.BackColor.IsEqualTo(Form.BackColorShadow, Form.ColorsDifferencePercent))
             {
                 // Light bases are darkened slightly; dark bases are lightened a lot so the pressed
                 // state still shows.
-                per = Form.BackColor.IsLightColor() ? -0.15 : 0.75;
-                result = Form.BackColor.Change(per);
+                result = Form.BackColor.Change(Form.BackColor.IsLightColor() ? -0.15 : 0.75);
             }
             else
             {
@@ -69,13 +67,11 @@ namespace PeldeNo
             if (Form == null) return color;
 
             Color result = Color.Empty;
-            double per = 0;
             double diff = Form.BackColor.Diff(Form.BackColorShadow);
 
             if (Form.BackColor.IsEqualTo(Form.BackColorShadow, Form.ColorsDifferencePercent))
             {
-                per = Form.BackColor.IsLightColor() ? -0.1 : 0.5;
-                result = Form.BackColor.Change(per);
+                result = Form.BackColor.Change(Form.BackColor.IsLightColor() ? -0.1 : 0.5);
             }
             else
             {
