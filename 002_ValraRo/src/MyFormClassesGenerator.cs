@@ -35,9 +35,7 @@ namespace ValraRo
 
 				var files = info.GetFiles();
 
-				var list = files.Where(file => Path.GetExtension(file.FullName).ToLower() == ".jdf").Select(file => Path.GetFileNameWithoutExtension(file.Name)).ToList();
-
-				return list.ToArray();
+				return files.Where(file => Path.GetExtension(file.FullName).ToLower() == ".jdf").Select(file => Path.GetFileNameWithoutExtension(file.Name)).ToArray();
 			}
 			catch
 			{
@@ -58,18 +56,18 @@ namespace ValraRo
 
 			var header = Properties.Resources.HeaderCSharp;
 
-			R(ref header, "<Date>", DateTime.Now.ToShortDateString());
+			Replace(ref header, "<Date>", DateTime.Now.ToShortDateString());
 
-			R(ref header, "<Time>", DateTime.Now.ToShortTimeString());
+			Replace(ref header, "<Time>", DateTime.Now.ToShortTimeString());
 
-			R(ref header, "<namespace>", "JdFormDll.Decorator");
+			Replace(ref header, "<namespace>", "JdFormDll.Decorator");
 
 			// Without the library option both placeholders are blanked; with it "<reflection>" is
 			// filled, and "<assembly>" is blanked as well.
 			if (!reflection)
 			{
-				R(ref header, "<reflection>", string.Empty);
-				R(ref header, "<assembly>", string.Empty);
+				Replace(ref header, "<reflection>", string.Empty);
+				Replace(ref header, "<assembly>", string.Empty);
 			}
 			else
 			{
@@ -88,12 +86,12 @@ namespace ValraRo
 				reflections += "[assembly: AssemblyTrademark(\"(C) John Doe\")]\r\n";
 				reflections += "[assembly: ComVisible(false)]\r\n";
 
-				R(ref header, "<reflection>", reflections);
-				R(ref header, "<assembly>", string.Empty);
+				Replace(ref header, "<reflection>", reflections);
+				Replace(ref header, "<assembly>", string.Empty);
 			}
 
 			var join = string.Empty;
-			var files2 = string.Empty;
+			var members = string.Empty;
 
 			var counter = 0;
 
@@ -101,46 +99,46 @@ namespace ValraRo
 
 			foreach (var file in files)
 			{
-				var path = System.IO.Path.Combine(Decorator.MyFormPath, file.Trim() + ".jdf");
+				var path = Path.Combine(Decorator.MyFormPath, file.Trim() + ".jdf");
 
 				properties.Add(new MyFormProperties(path, Decorator));
 
 				// Spaces become underscores so a file name can serve as an identifier; other
 				// characters that are not legal in an identifier pass through unchanged, and two
 				// names that differ only by space versus underscore yield duplicate members.
-				files2 += join + "\t\t" + file.Trim().Replace(" ", "_").Trim() + string.Format(" = {0}", counter++);
+				members += join + "\t\t" + file.Trim().Replace(" ", "_").Trim() + string.Format(" = {0}", counter++);
 
 				// Separator is set only after the first entry, so the list has no leading comma.
 				join = ",\r\n";
 			}
 
-			R(ref header, "<files>", files2);
+			Replace(ref header, "<files>", members);
 
-			R(ref header, "<class>", "Skins");
+			Replace(ref header, "<class>", "Skins");
 
 			// One assignment per property, in a fixed order; the last one takes no trailing line
 			// break so the template controls the spacing after it.
-			var properties2 = new StringBuilder();
+			var assignments = new StringBuilder();
 
-			properties2.Append(CreateProperty("BackColor"));
-			properties2.Append(CreateProperty("BackColorShadow"));
-			properties2.Append(CreateProperty("BorderColor"));
-			properties2.Append(CreateProperty("TextCaptionColor"));
-			properties2.Append(CreateProperty("TextCaptionColorShadow"));
-			properties2.Append(CreateProperty("ForeColor"));
-			properties2.Append(CreateProperty("BorderStyle"));
-			properties2.Append(CreateProperty("CaptionBorderRoundPercent"));
-			properties2.Append(CreateProperty("ColorsDifferencePercent"));
-			properties2.Append(CreateProperty("TextCaptionAlignment"));
-			properties2.Append(CreateProperty("TextCaptionShadow"));
-			properties2.Append(CreateProperty("IsResizable"));
-			properties2.Append(CreateProperty("IsMoveable"));
-			properties2.Append(CreateProperty("ShowClientBorder"));
-			properties2.Append(CreateProperty("ShowCaptionBorder"));
-			properties2.Append(CreateProperty("ShowTooltip"));
-			properties2.Append(CreateProperty("TextCaptionFont", false));
+			assignments.Append(CreateProperty("BackColor"));
+			assignments.Append(CreateProperty("BackColorShadow"));
+			assignments.Append(CreateProperty("BorderColor"));
+			assignments.Append(CreateProperty("TextCaptionColor"));
+			assignments.Append(CreateProperty("TextCaptionColorShadow"));
+			assignments.Append(CreateProperty("ForeColor"));
+			assignments.Append(CreateProperty("BorderStyle"));
+			assignments.Append(CreateProperty("CaptionBorderRoundPercent"));
+			assignments.Append(CreateProperty("ColorsDifferencePercent"));
+			assignments.Append(CreateProperty("TextCaptionAlignment"));
+			assignments.Append(CreateProperty("TextCaptionShadow"));
+			assignments.Append(CreateProperty("IsResizable"));
+			assignments.Append(CreateProperty("IsMoveable"));
+			assignments.Append(CreateProperty("ShowClientBorder"));
+			assignments.Append(CreateProperty("ShowCaptionBorder"));
+			assignments.Append(CreateProperty("ShowTooltip"));
+			assignments.Append(CreateProperty("TextCaptionFont", false));
 
-			R(ref header, "<property>", properties2.ToString());
+			Replace(ref header, "<property>", assignments.ToString());
 
 			// Each block below declares one array per property, with one entry per skin in the
 			// same order as the enum.
@@ -192,36 +190,36 @@ namespace ValraRo
 
 			var bools = properties.Select(p => p.IsResizable).ToList();
 
-			body.Append(Createbool("bool", "IsResizable", bools));
+			body.Append(CreateBool("bool", "IsResizable", bools));
 
 			bools = properties.Select(p => p.IsMoveable).ToList();
 
-			body.Append(Createbool("bool", "IsMoveable", bools));
+			body.Append(CreateBool("bool", "IsMoveable", bools));
 
 			bools = properties.Select(p => p.ShowClientBorder).ToList();
 
-			body.Append(Createbool("bool", "ShowClientBorder", bools));
+			body.Append(CreateBool("bool", "ShowClientBorder", bools));
 
 			bools = properties.Select(p => p.ShowCaptionBorder).ToList();
 
-			body.Append(Createbool("bool", "ShowCaptionBorder", bools));
+			body.Append(CreateBool("bool", "ShowCaptionBorder", bools));
 
 			bools = properties.Select(p => p.ShowTooltip).ToList();
 
-			body.Append(Createbool("bool", "ShowTooltip", bools));
+			body.Append(CreateBool("bool", "ShowTooltip", bools));
 
 			var fonts = properties.Select(p => p.TextCaptionFont).ToList();
 
 			body.Append(CreateFont("Font", "TextCaptionFont", fonts));
 
-			R(ref header, "<body>", body.ToString());
+			Replace(ref header, "<body>", body.ToString());
 
 			// Done last because the header and the inserted body both contain the placeholder; a
 			// public class is only generated along with the library attributes.
 			if (!reflection)
-				R(ref header, "<access>", "internal");
+				Replace(ref header, "<access>", "internal");
 			else
-				R(ref header, "<access>", "public");
+				Replace(ref header, "<access>", "public");
 
 			return header;
 		}
@@ -238,14 +236,14 @@ namespace ValraRo
 
 			var header = Properties.Resources.HeaderVB;
 
-			R(ref header, "<Date>", DateTime.Now.ToShortDateString());
+			Replace(ref header, "<Date>", DateTime.Now.ToShortDateString());
 
-			R(ref header, "<Time>", DateTime.Now.ToShortTimeString());
+			Replace(ref header, "<Time>", DateTime.Now.ToShortTimeString());
 
-			R(ref header, "<namespace>", "JdFormDll.Decorator");
+			Replace(ref header, "<namespace>", "JdFormDll.Decorator");
 
 			var join = string.Empty;
-			var files2 = string.Empty;
+			var members = string.Empty;
 
 			var counter = 0;
 
@@ -253,40 +251,40 @@ namespace ValraRo
 
 			foreach (var file in files)
 			{
-				var path = System.IO.Path.Combine(Decorator.MyFormPath, file.Trim() + ".jdf");
+				var path = Path.Combine(Decorator.MyFormPath, file.Trim() + ".jdf");
 
 				properties.Add(new MyFormProperties(path, Decorator));
 
-				files2 += join + "\t\t" + file.Trim().Replace(" ", "_").Trim() + string.Format(" = {0}", counter++);
+				members += join + "\t\t" + file.Trim().Replace(" ", "_").Trim() + string.Format(" = {0}", counter++);
 
 				join = "\r\n";
 			}
 
-			R(ref header, "<files>", files2);
+			Replace(ref header, "<files>", members);
 
-			R(ref header, "<class>", "Skins");
+			Replace(ref header, "<class>", "Skins");
 
-			var properties2 = new StringBuilder();
+			var assignments = new StringBuilder();
 
-			properties2.Append(CreateProperty("BackColor", true, true));
-			properties2.Append(CreateProperty("BackColorShadow", true, true));
-			properties2.Append(CreateProperty("BorderColor", true, true));
-			properties2.Append(CreateProperty("TextCaptionColor", true, true));
-			properties2.Append(CreateProperty("TextCaptionColorShadow", true, true));
-			properties2.Append(CreateProperty("ForeColor", true, true));
-			properties2.Append(CreateProperty("BorderStyle", true, true));
-			properties2.Append(CreateProperty("CaptionBorderRoundPercent", true, true));
-			properties2.Append(CreateProperty("ColorsDifferencePercent", true, true));
-			properties2.Append(CreateProperty("TextCaptionAlignment", true, true));
-			properties2.Append(CreateProperty("TextCaptionShadow", true, true));
-			properties2.Append(CreateProperty("IsResizable", true, true));
-			properties2.Append(CreateProperty("IsMoveable", true, true));
-			properties2.Append(CreateProperty("ShowClientBorder", true, true));
-			properties2.Append(CreateProperty("ShowCaptionBorder", true, true));
-			properties2.Append(CreateProperty("ShowTooltip", true, true));
-			properties2.Append(CreateProperty("TextCaptionFont", false, true));
+			assignments.Append(CreateProperty("BackColor", true, true));
+			assignments.Append(CreateProperty("BackColorShadow", true, true));
+			assignments.Append(CreateProperty("BorderColor", true, true));
+			assignments.Append(CreateProperty("TextCaptionColor", true, true));
+			assignments.Append(CreateProperty("TextCaptionColorShadow", true, true));
+			assignments.Append(CreateProperty("ForeColor", true, true));
+			assignments.Append(CreateProperty("BorderStyle", true, true));
+			assignments.Append(CreateProperty("CaptionBorderRoundPercent", true, true));
+			assignments.Append(CreateProperty("ColorsDifferencePercent", true, true));
+			assignments.Append(CreateProperty("TextCaptionAlignment", true, true));
+			assignments.Append(CreateProperty("TextCaptionShadow", true, true));
+			assignments.Append(CreateProperty("IsResizable", true, true));
+			assignments.Append(CreateProperty("IsMoveable", true, true));
+			assignments.Append(CreateProperty("ShowClientBorder", true, true));
+			assignments.Append(CreateProperty("ShowCaptionBorder", true, true));
+			assignments.Append(CreateProperty("ShowTooltip", true, true));
+			assignments.Append(CreateProperty("TextCaptionFont", false, true));
 
-			R(ref header, "<property>", properties2.ToString());
+			Replace(ref header, "<property>", assignments.ToString());
 
 			var body = new StringBuilder();
 
@@ -336,29 +334,29 @@ namespace ValraRo
 
 			var bools = properties.Select(p => p.IsResizable).ToList();
 
-			body.Append(Createbool("Boolean", "IsResizable", bools, true));
+			body.Append(CreateBool("Boolean", "IsResizable", bools, true));
 
 			bools = properties.Select(p => p.IsMoveable).ToList();
 
-			body.Append(Createbool("Boolean", "IsMoveable", bools, true));
+			body.Append(CreateBool("Boolean", "IsMoveable", bools, true));
 
 			bools = properties.Select(p => p.ShowClientBorder).ToList();
 
-			body.Append(Createbool("Boolean", "ShowClientBorder", bools, true));
+			body.Append(CreateBool("Boolean", "ShowClientBorder", bools, true));
 
 			bools = properties.Select(p => p.ShowCaptionBorder).ToList();
 
-			body.Append(Createbool("Boolean", "ShowCaptionBorder", bools, true));
+			body.Append(CreateBool("Boolean", "ShowCaptionBorder", bools, true));
 
 			bools = properties.Select(p => p.ShowTooltip).ToList();
 
-			body.Append(Createbool("Boolean", "ShowTooltip", bools, true));
+			body.Append(CreateBool("Boolean", "ShowTooltip", bools, true));
 
 			var fonts = properties.Select(p => p.TextCaptionFont).ToList();
 
 			body.Append(CreateFont("Font", "TextCaptionFont", fonts, true));
 
-			R(ref header, "<body>", body.ToString());
+			Replace(ref header, "<body>", body.ToString());
 
 			return header;
 		}
@@ -400,8 +398,8 @@ namespace ValraRo
 				value = "\t\t\tNew Font(\"{0}\",{1}F,{2})";
 			}
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
 
 			foreach (var font in fonts)
@@ -411,29 +409,29 @@ namespace ValraRo
 				// FontStyle.Italic" (" Or " in VB). A regular font yields "FontStyle.Regular".
 				var styles = font.Style.ToString().Split(new[] { "," }, StringSplitOptions.None);
 
-				var join2 = string.Empty;
-				var styles2 = string.Empty;
+				var flagJoin = string.Empty;
+				var flags = string.Empty;
 				
 				foreach(var style in styles)
 				{
-					styles2 += join2 + string.Format("FontStyle.{0}",style.Trim());					
-					join2 = " | ";
+					flags += flagJoin + string.Format("FontStyle.{0}",style.Trim());					
+					flagJoin = " | ";
 					if (isvb)
-						join2 = " Or ";
+						flagJoin = " Or ";
 				}
 
 				// The size is written with a dot even under a culture that uses a comma decimal
 				// separator, so 8,25 becomes "8.25f" and stays a valid literal.
-				list += join + string.Format(value, font.Name, font.Size.ToString().Replace(",", "."), styles2);
+				list += join + string.Format(value, font.Name, font.Size.ToString().Replace(",", "."), flags);
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
 
-		private string Createbool(string type, string property, List<bool> bools, bool isvb = false)
+		private string CreateBool(string type, string property, List<bool> bools, bool isvb = false)
 		{
 			var list = string.Empty;
 
@@ -449,26 +447,26 @@ namespace ValraRo
 				value = "\t\t\t{0}";
 			}
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
 
-			foreach (var bool2 in bools)
+			foreach (var flag in bools)
 			{
-				var bool3 = bool2.ToString();
+				var text = flag.ToString();
 
 				// bool.ToString gives "True"/"False"; C# needs lower case, while VB accepts the
 				// capitalised form as is.
 				if (!isvb)
 				{ 
-					bool3 = bool3.ToLower();
+					text = text.ToLower();
 				}
 			
-				list += join + string.Format(value, bool3);
+				list += join + string.Format(value, text);
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
@@ -488,8 +486,8 @@ namespace ValraRo
 			if (isvb)
 				body = Properties.Resources.BodyVB;
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
 			var value = "\t\t\tShadow.{0}";
 
@@ -502,7 +500,7 @@ namespace ValraRo
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
@@ -518,8 +516,8 @@ namespace ValraRo
 			if (isvb)
 				body = Properties.Resources.BodyVB;
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
 			var value = "\t\t\tContentAlignment.{0}";
 
@@ -532,7 +530,7 @@ namespace ValraRo
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
@@ -540,7 +538,7 @@ namespace ValraRo
 		/// <summary>
 		/// Writes the enum member name through its ToString, as with Shadow.
 		/// </summary>
-		private string CreatePercent(string type, string property, List<Percent> borders, bool isvb = false)
+		private string CreatePercent(string type, string property, List<Percent> percents, bool isvb = false)
 		{
 			var list = string.Empty;
 
@@ -556,16 +554,16 @@ namespace ValraRo
 				value = "\t\t\tPercent.{0}";
 			}
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
-			foreach (var border in borders)
+			foreach (var percent in percents)
 			{
-				list += join + string.Format(value, border);
+				list += join + string.Format(value, percent);
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
@@ -586,8 +584,8 @@ namespace ValraRo
 				value = "\t\t\tBorder3DStyle.{0}";
 			}
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
 			foreach (var border in borders)
 			{
@@ -595,7 +593,7 @@ namespace ValraRo
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
@@ -616,8 +614,8 @@ namespace ValraRo
 				value = "\t\t\tColor.FromArgb({0},{1},{2},{3})";
 			}
 
-			R(ref body, "<type>", type);
-			R(ref body, "<property>", property);
+			Replace(ref body, "<type>", type);
+			Replace(ref body, "<property>", property);
 
 			foreach (var color in colors)
 			{
@@ -628,7 +626,7 @@ namespace ValraRo
 				join = ",\r\n";
 			}
 
-			R(ref body, "<values>", list);
+			Replace(ref body, "<values>", list);
 
 			return body;
 		}
@@ -636,7 +634,7 @@ namespace ValraRo
 		/// <summary>
 		/// Replaces every occurrence of the placeholder, not just the first one.
 		/// </summary>
-		private void R(ref string str, string from, string to)
+		private void Replace(ref string str, string from, string to)
 		{
 			str = str.Replace(from, to);
 		}
